@@ -147,7 +147,6 @@ Namespace ASP
             MyBase.FrameworkInitialize()
             __BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
-            Me.ValidateRequestMode = Global.System.Web.UI.ValidateRequestMode.Disabled
         End Sub
 
         <DebuggerNonUserCode>
