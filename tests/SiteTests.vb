@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Http
-Imports System.Text.RegularExpressions
-Imports Xunit
-
 ''' <summary>
 ''' Talks HTTP to the site as start.sh serves it; test.sh starts it first.
 ''' </summary>
